@@ -26,6 +26,9 @@ Imports System.Runtime.InteropServices
 
 <Assembly: CLSCompliant(True)>
 
+' The tests call the module's Friend members.
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("SimpleWeb.Tests")>
+
 ' Don't change the following GUID except you reuse this template
 ' to create a new project.
 

@@ -175,4 +175,17 @@ Partial Public NotInheritable Class MySettings
         End Set
     End Property
 End Class
+
+<Global.Microsoft.VisualBasic.HideModuleNameAttribute(), _
+ Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+ Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()> _
+Friend Module MySettingsProperty
+
+    <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")> _
+    Friend ReadOnly Property Settings() As Global.SimpleWeb.My.MySettings
+        Get
+            Return Global.SimpleWeb.My.MySettings.Default
+        End Get
+    End Property
+End Module
 End Namespace
