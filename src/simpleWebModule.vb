@@ -110,7 +110,7 @@ Module simpleWebModule
             Exit Sub
         End If
         ' Assemble pure-html template
-        Dim tempHTML As String = userhtml(0) + userhtml(1) + userhtml(2) + startMarker + endMarker + userhtml(3) + userhtml(4)
+        Dim tempHTML As String = PageTemplate("[DOCTITLE]")
 
         ' Load files in main directory
         subdepth = 0
@@ -401,16 +401,7 @@ Module simpleWebModule
 
             ' Assemble html document
 
-            Dim doctop = "<!DOCTYPE html>
-<html>
-<head>
-<META http-equiv=""Content-Type"" content=""text/html; charset= utf-8"">
- <title> " + docTitle + "</title>" + vbCrLf + userhtml(0) + vbCrLf + "</head>" + vbCrLf + "<body>" + vbCrLf + userhtml(1) + vbCrLf + userhtml(2)
-
-
-            Dim tempend As String = userhtml(3) + vbCrLf + userhtml(4) + vbCrLf + "</body>" + vbCrLf + "</html>"
-
-            fstring = doctop + Environment.NewLine + startMarker + Environment.NewLine + bodyContent + endMarker + Environment.NewLine + tempend
+            fstring = Replace(PageTemplate(" " + docTitle), startMarker + endMarker, startMarker + Environment.NewLine + bodyContent + endMarker)
 
             ' The date is wrapped in markers so that UpdateHTMLFiles can carry it into a new
             ' template. It is the source file's last write time, formatted in the current culture.
@@ -449,6 +440,21 @@ Module simpleWebModule
         Else
             Return True
         End If
+    End Function
+
+    ''' <summary>
+    ''' The page around the user templates, with the content markers side by side: ConvertMarkdown
+    ''' puts the content between them, ReplaceHTMLFile a page's old content.
+    ''' </summary>
+    Private Function PageTemplate(ByVal docTitle As String) As String
+        Dim doctop = "<!DOCTYPE html>
+<html>
+<head>
+<META http-equiv=""Content-Type"" content=""text/html; charset= utf-8"">
+ <title>" + docTitle + "</title>" + vbCrLf + userhtml(0) + vbCrLf + "</head>" + vbCrLf + "<body>" + vbCrLf + userhtml(1) + vbCrLf + userhtml(2)
+        Dim tempend As String = userhtml(3) + vbCrLf + userhtml(4) + vbCrLf + "</body>" + vbCrLf + "</html>"
+
+        Return doctop + Environment.NewLine + startMarker + endMarker + Environment.NewLine + tempend
     End Function
 
     Public Function CreateReport()
