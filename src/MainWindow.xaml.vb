@@ -37,11 +37,11 @@ Partial Public Class MainWindow
             End If
         Catch
             MsgBox("Max. open files must be a number between 1 and 10.", MsgBoxStyle.OkOnly, "Error")
-            ' If parsing failed, maxOpen is still 0, so typing 300 resets the box to 1, not 10.
-            If maxOpen > 10 Then
+            ' The typed number decides, as maxOpen stays 0 where parsing failed (300, say).
+            If Val(openFilesMax.Text) > 10 Then
                 openFilesMax.Text = "10"
             End If
-            If maxOpen < 1 Then
+            If Val(openFilesMax.Text) < 1 Then
                 openFilesMax.Text = "1"
             End If
             ' Nothing else has been written or saved yet, so a rejected value leaves every other
@@ -134,10 +134,8 @@ Partial Public Class MainWindow
                 Exit Sub
             End If
 
-            ' Check if target is subdirectory of source
-            If InStr(htmlDirTextBlock.Text, mdDirTextBlock.Text) And CBool(htmlDirTextBlock.Text <> mdDirTextBlock.Text) Then
-                ' InStr is nonzero when the source path appears anywhere in the target path, so
-                ' with source C:\docs the target C:\docs2 is also rejected.
+            ' Check if target is subdirectory of source: the target path starts with the source path and a "\"
+            If InStr(htmlDirTextBlock.Text.TrimEnd("\"c) & "\", mdDirTextBlock.Text.TrimEnd("\"c) & "\") = 1 And CBool(htmlDirTextBlock.Text <> mdDirTextBlock.Text) Then
                 MsgBox("HTML-Directory is a subdirectory of ODT-Directory. This will cause an infinite loop. Change the paths.", MsgBoxStyle.OkOnly, "Error")
                 Exit Sub
             End If
@@ -175,8 +173,7 @@ Partial Public Class MainWindow
 
     Private Sub SaveButtonClicked(sender As Object, e As RoutedEventArgs) Handles saveConfigButton.Click
 
-        ' The result is not checked here, so the file dialog opens even after a rejected value.
-        SaveOptions()
+        If Not SaveOptions() Then Exit Sub
 
         Dim fileDialog As New System.Windows.Forms.SaveFileDialog With {
              .Filter = "SimpleWeb config files (*.swc)|*.swc"

@@ -216,8 +216,8 @@ Module simpleWebModule
         ' "C:\md\a\note.md" gives "\note". This relies on every file path starting with sourceDir
         ' plus subpath.
         fbn = Strings.Right(fbn, fbn.Length - (My.Settings.sourceDir.Length + subpath.Length))
-        ' The full file path of the final html file to be created is the target folder plus the subpath plus the bfn plus new extension
-        Dim htmlFstr As String = My.Settings.htmlDir + subpath + fbn + ".html"
+        ' The full file path of the html file that ConvertMarkdown writes is the target folder plus the subpath (with mapping on) plus the bfn plus new extension
+        Dim htmlFstr As String = My.Settings.htmlDir + If(My.Settings.mapDirectories, subpath, "") + fbn + ".html"
 
         ' DETERMINE IF FILE SHOULD BE PROCESSED
         ' Should the file be processed? Is it .md?

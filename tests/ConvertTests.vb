@@ -43,6 +43,19 @@ Public Class ConvertTests
     End Sub
 
     <Fact>
+    Public Sub ConvertWithoutMappingOmitsUpToDateFlatPagesOfSubfolderFiles()
+        WriteFile("md/sub/b.md", "# Beta")
+        File.SetLastWriteTime(WriteFile("html/b.html", "newer"), Date.Now.AddHours(1))
+        Global.SimpleWeb.My.Settings.createAll = False
+        Global.SimpleWeb.My.Settings.mapDirectories = False
+
+        ClosingMessages(AddressOf simpleWebModule.BatchProcess)
+
+        Assert.Equal("newer", ReadFile("html/b.html"))
+        Assert.False(Directory.Exists(Path.Combine(htmlDir, "sub")))
+    End Sub
+
+    <Fact>
     Public Sub ReportCountsAndListsCreatedFailedAndOmittedFiles()
         Dim created As String = WriteFile("md/a.md", "# Alpha")
         ' Markdig refuses input nested this deeply.
