@@ -15,16 +15,16 @@ Partial Public Class Window1
 
         templateBoxes = {headTextBox, headerTextBox, main1TextBox, main2TextBox, footerTextBox}
         simpleWebModule.ReadUserTemplates()
-        For i As Integer = 0 To userfilenames.Length - 1
-            templateBoxes(i).Text = simpleWebModule.AddLineBreaks(userhtml(i))
+        For i As Integer = 0 To simpleWebModule.userfilenames.Length - 1
+            templateBoxes(i).Text = simpleWebModule.AddLineBreaks(simpleWebModule.userhtml(i))
         Next
 
     End Sub
 
     Private Sub SaveTemplates()
-        For i As Integer = 0 To userfilenames.Length - 1
-            userhtml(i) = templateBoxes(i).Text
-            System.IO.File.WriteAllText(userfilenames(i), userhtml(i))
+        For i As Integer = 0 To simpleWebModule.userfilenames.Length - 1
+            simpleWebModule.userhtml(i) = templateBoxes(i).Text
+            System.IO.File.WriteAllText(simpleWebModule.userfilenames(i), simpleWebModule.userhtml(i))
         Next
     End Sub
 

@@ -4,9 +4,8 @@
 Namespace Global.Microsoft.WindowsAPICodePack.Dialogs
 
     Public Enum CommonFileDialogResult
-        None = 0
-        Ok = 1
-        Cancel = 2
+        Ok
+        Cancel
     End Enum
 
     Public Class CommonOpenFileDialog
