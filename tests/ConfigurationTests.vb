@@ -1,5 +1,3 @@
-Imports System.Configuration
-
 Public Class ConfigurationTests
     Inherits ModuleTestBase
 
@@ -9,9 +7,9 @@ Public Class ConfigurationTests
     ''' <summary>
     ''' Under Mono, My.Settings.Save() writes user.config at another path than the one
     ''' SaveConfiguration copies; on .NET Framework they are one file. So the test places the
-    ''' settings it chose at the path SaveConfiguration reads.
+    ''' settings it chose at the path SaveConfiguration reads, and returns that path.
     ''' </summary>
-    Private Sub PlaceUserConfig()
+    Private Function PlaceUserConfig() As String
         Dim settings = Global.SimpleWeb.My.Settings
         Dim config As XDocument =
             <?xml version="1.0" encoding="utf-8"?>
@@ -31,7 +29,8 @@ Public Class ConfigurationTests
         Dim configPath As String = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.PerUserRoamingAndLocal).FilePath
         Directory.CreateDirectory(Path.GetDirectoryName(configPath))
         config.Save(configPath)
-    End Sub
+        Return configPath
+    End Function
 
     Private Function CurrentSettings() As Object()
         Return savedNames.Select(Function(name) Global.SimpleWeb.My.Settings(name)).ToArray()
@@ -78,10 +77,9 @@ Public Class ConfigurationTests
         ' Every file of a configuration but the footer template, with other values in each.
         Dim settings = Global.SimpleWeb.My.Settings
         settings.sourceDir = "elsewhere"
-        PlaceUserConfig()
         Dim partialDir As String = Path.Combine(root, "partial")
         Directory.CreateDirectory(partialDir)
-        File.Copy(ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.PerUserRoamingAndLocal).FilePath, Path.Combine(partialDir, "user.config"))
+        File.Copy(PlaceUserConfig(), Path.Combine(partialDir, "user.config"))
         For Each name As String In simpleWebModule.userfilenames.Take(4)
             File.WriteAllText(Path.Combine(partialDir, name), "changed")
         Next
