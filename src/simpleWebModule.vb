@@ -312,7 +312,7 @@ Module simpleWebModule
 
         ' ASSEMBLY
         ' Take content of html (between markers) and insert into template
-        fileString = contentRegEx.Replace(template, content)
+        fileString = contentRegEx.Replace(template, content.Replace("$", "$$"))
         fileString = fileString.Replace("[DOCTITLE]", title)
         fileString = fileString.Replace("[VARDATE]", htmlDate)
 

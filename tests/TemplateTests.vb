@@ -3,7 +3,7 @@ Public Class TemplateTests
 
     <Fact>
     Public Sub UpdateHTMLFilesRewrapsPagesInTheCurrentTemplates()
-        Dim aMd As String = WriteFile("md/a.md", "# Alpha" & vbLf & vbLf & "Some *text*.")
+        Dim aMd As String = WriteFile("md/a.md", "# Alpha" & vbLf & vbLf & "Some *text* for $1.")
         WriteFile("md/sub/b.md", "# Beta")
         ClosingMessages(AddressOf simpleWebModule.BatchProcess)
         Dim broken As String = WriteFile("html/broken.html", "<p>no markers</p>")
@@ -18,7 +18,7 @@ Public Class TemplateTests
         Assert.Contains("<title> Alpha</title>", page)
         Assert.Contains("<body>" & vbCrLf & "<nav></nav>", page)
         Assert.DoesNotContain("<header>", page)
-        Assert.Contains(simpleWebModule.startMarker & Environment.NewLine & "<h1>Alpha</h1>" & vbLf & "<p>Some <em>text</em>.</p>" & vbLf & simpleWebModule.endMarker, page)
+        Assert.Contains(simpleWebModule.startMarker & Environment.NewLine & "<h1>Alpha</h1>" & vbLf & "<p>Some <em>text</em> for $1.</p>" & vbLf & simpleWebModule.endMarker, page)
         Assert.Contains("<footer>Updated <!-- dateStart -->" & File.GetLastWriteTime(aMd).ToString() & "<!-- dateEnd --></footer>" & vbCrLf & "</body>", page)
         Assert.Contains("<nav>../</nav>", ReadFile("html/sub/b.html"))
         Assert.Equal("<p>no markers</p>", File.ReadAllText(broken))
