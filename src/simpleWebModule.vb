@@ -346,7 +346,7 @@ Module simpleWebModule
         Dim success As Boolean = True
         For i As Integer = 0 To userfilenames.Length - 1
             If File.Exists(userfilenames(i)) = True Then
-                Using fs As New FileStream(userfilenames(i), FileMode.Open, FileAccess.ReadWrite)
+                Using fs As New FileStream(userfilenames(i), FileMode.Open, FileAccess.Read)
                     Using sr As New StreamReader(fs)
                         userhtml(i) = sr.ReadToEnd
                         sr.Close()
@@ -417,8 +417,8 @@ Module simpleWebModule
             End If
             fstring = Replace(fstring, "[VARLINK]", relativeLink)  ' add an extra "../" for each subdirectory depth
 
-            ' remove all empty title tags
-            Dim titleRegEx As New Regex("<p><title>(.|\r|\n|\r\n) *?</title></p>")
+            ' remove the title tags that fill a paragraph, empty or not
+            Dim titleRegEx As New Regex("<p><title>(.|\r|\n|\r\n)*?</title></p>")
             fstring = titleRegEx.Replace(fstring, "")
 
             ' WRITE TO HTML FILE
