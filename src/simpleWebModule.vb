@@ -21,18 +21,16 @@ Module simpleWebModule
     ''' Module-level state shared by ProcessDirectory, ManageFile and ConvertMarkdown. It holds the
     ''' directory path relative to the root and starts with "\", e.g. "\a\b".
     ''' </summary>
-    Private Dim subpath As String                       ' Track current path within subdirectories
-    Private Dim fbn As String                           ' Basename (filename excluding extension and not prefixed by directories
-    Private Dim fileExtension As String                  ' File extension
+    Private subpath As String                           ' Track current path within subdirectories
+    Private fbn As String                               ' Basename (filename excluding extension and not prefixed by directories
     ''' <summary>
     ''' Incremented on entry and decremented on exit, so it equals the nesting level of the
     ''' directory being processed. [VARLINK] gets one "../" per level.
     ''' </summary>
-    Private Dim subdepth As Integer                     ' Track level of subdirectories (markdown)
-    Private Dim mdDate As Date                          ' Date in front matter of .md file
-    Private Dim htmlDate As Date                        ' HTML date in front matter
+    Private subdepth As Integer                         ' Track level of subdirectories (markdown)
+    Private mdDate As Date                              ' Date in front matter of .md file
 
-    Friend Dim userhtml() As String = {"", "", "", "", ""}
+    Friend userhtml() As String = {"", "", "", "", ""}
     Private ci As CultureInfo = CultureInfo.CurrentCulture
     Dim stopProcess As Boolean = True                   ' Indicate that processing should stop
     Private filesSucceeded As New List(Of String)  ' Files successfully created or updates (before running report), full paths
