@@ -11,7 +11,7 @@ Module simpleWebModule
     ''' </summary>
     Friend ReadOnly userfilenames() As String = {"head.xhtml", "header.xhtml", "main1.xhtml", "main2.xhtml", "footer.xhtml"}
     ''' <summary>
-    ''' These must match the literal markers in the content regex in ReplaceHTMLFile, or existing
+    ''' ReplaceHTMLFile finds a page's content between these, so changing them means existing
     ''' pages can no longer be updated.
     ''' </summary>
     Friend ReadOnly startMarker As String = "<!-- startContent -->"
@@ -297,7 +297,7 @@ Module simpleWebModule
         End If
 
         ' Get content
-        Dim contentRegEx As Regex = New Regex("<!-- startContent -->(.|\s)*?<!-- endContent -->")
+        Dim contentRegEx As Regex = New Regex(startMarker + "(.|\s)*?" + endMarker)
         Dim contentMatch As Match = contentRegEx.Match(fileString)
         ' The file is left untouched and counted as failed.
         If Not contentMatch.Success Then
@@ -509,7 +509,7 @@ Module simpleWebModule
         Dim success As Boolean = True
         ' All six files must sit at the archive root. Otherwise no setting or template is changed.
         success = File.Exists(tempDir + "/user.config")
-        For i As Integer = 0 To 4
+        For i As Integer = 0 To userfilenames.Length - 1
             success = success And File.Exists(tempDir + "/" + userfilenames(i))
         Next
 
@@ -554,7 +554,7 @@ Module simpleWebModule
 
             ' Overwrites the templates in the working directory. userhtml is not reloaded here;
             ' BatchProcess rereads the files when it starts.
-            For i As Integer = 0 To 4
+            For i As Integer = 0 To userfilenames.Length - 1
                 File.Copy(tempDir + "/" + userfilenames(i), userfilenames(i), True)
             Next
         Else
@@ -576,7 +576,7 @@ Module simpleWebModule
         Dim configFile As String = System.Configuration.ConfigurationManager.OpenExeConfiguration(System.Configuration.ConfigurationUserLevel.PerUserRoamingAndLocal).FilePath
         File.Copy(configFile, "temp/user.config", True)
         ' Add html files to temp directory
-        For i As Integer = 0 To 4
+        For i As Integer = 0 To userfilenames.Length - 1
             File.Copy(userfilenames(i), "temp/" + userfilenames(i), True)
         Next
 
