@@ -135,7 +135,7 @@ Partial Public Class MainWindow
             End If
 
             ' Check if target is subdirectory of source: the target path starts with the source path and a "\"
-            If InStr(htmlDirTextBlock.Text.TrimEnd("\"c) & "\", mdDirTextBlock.Text.TrimEnd("\"c) & "\") = 1 And CBool(htmlDirTextBlock.Text <> mdDirTextBlock.Text) Then
+            If InStr(htmlDirTextBlock.Text.TrimEnd("\"c) & "\", mdDirTextBlock.Text.TrimEnd("\"c) & "\") = 1 And htmlDirTextBlock.Text <> mdDirTextBlock.Text Then
                 MsgBox("HTML-Directory is a subdirectory of ODT-Directory. This will cause an infinite loop. Change the paths.", MsgBoxStyle.OkOnly, "Error")
                 Exit Sub
             End If

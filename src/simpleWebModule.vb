@@ -79,7 +79,7 @@ Module simpleWebModule
         If My.Settings.openFiles = True And filesSucceeded.Count > 0 Then
             ' The setting is a Byte. With 0 the range is 0 To -1 and nothing opens. With 3 and two
             ' successes, only indexes 0 and 1 pass the check below.
-            For i = 0 To CType(My.Settings.maxOpenFiles - 1, Integer)
+            For i = 0 To My.Settings.maxOpenFiles - 1
                 If i < My.Settings.maxOpenFiles And i < filesSucceeded.Count Then
                     System.Diagnostics.Process.Start(htmlFilesCreated(i))
                 End If
@@ -548,8 +548,8 @@ Module simpleWebModule
             End Try
 
             ' Load html files
-            Dim confName As String = CType(SubstringLeft(fn, ".swc"), String)
-            My.Settings.configName = CType(SubstringRight(confName, "\"), String)
+            Dim confName As String = SubstringLeft(fn, ".swc")
+            My.Settings.configName = SubstringRight(confName, "\")
             My.Settings.Save()
 
             ' Overwrites the templates in the working directory. userhtml is not reloaded here;
@@ -601,8 +601,8 @@ Module simpleWebModule
         End Try
 
         ' Give the just-saved config file the config name
-        Dim ccName As String = CType(SubstringLeft(fn, ".swc"), String)
-        My.Settings.configName = CType(SubstringRight(ccName, "\"), String)
+        Dim ccName As String = SubstringLeft(fn, ".swc")
+        My.Settings.configName = SubstringRight(ccName, "\")
         My.Settings.Save()
     End Sub
 
