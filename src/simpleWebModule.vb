@@ -214,7 +214,7 @@ Module simpleWebModule
         ' "C:\md\a\note.md" gives "\note". This relies on every file path starting with sourceDir
         ' plus subpath.
         fbn = Strings.Right(fbn, fbn.Length - (My.Settings.sourceDir.Length + subpath.Length))
-        ' The full file path of the html file that ConvertMarkdown writes is the target folder plus the subpath (with mapping on) plus the bfn plus new extension
+        ' The full file path of the html file that ConvertMarkdown writes is the target folder plus the subpath (with mapping on) plus the fbn plus new extension
         Dim htmlFstr As String = My.Settings.htmlDir + If(My.Settings.mapDirectories, subpath, "") + fbn + ".html"
 
         ' DETERMINE IF FILE SHOULD BE PROCESSED
@@ -361,12 +361,12 @@ Module simpleWebModule
         Return success
     End Function
 
-    Public Function ConvertMarkdown(ByVal filestring As String)
+    Public Function ConvertMarkdown(ByVal fstr As String)
         Dim bodyContent As String = ""
         Dim fstring As String = ""
-        If File.Exists(filestring) Then
+        If File.Exists(fstr) Then
             Try
-                bodyContent = Markdig.Markdown.ToHtml(File.ReadAllText(filestring))
+                bodyContent = Markdig.Markdown.ToHtml(File.ReadAllText(fstr))
             Catch ex As Exception
                 Console.Out.WriteLine(ex)
                 Return False
